@@ -29,7 +29,7 @@ Public Class MultiLanguage
     End Function
 
     Public Shared Function AssemblyTitleUpdateLangText(ByVal iID As Integer) As String
-        Dim atTitle As AssemblyTitleAttribute = Attribute.GetCustomAttribute(Assembly.GetEntryAssembly(), GetType(AssemblyTitleAttribute))
+        Dim atTitle As AssemblyTitleAttribute = Attribute.GetCustomAttribute(Assembly.GetCallingAssembly(), GetType(AssemblyTitleAttribute))
         Return GetLangText(iID, If(atTitle Is Nothing, "", atTitle.Title))
     End Function
 
