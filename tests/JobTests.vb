@@ -4,6 +4,7 @@ Imports System.Globalization
 Imports System.IO
 Imports System.Reflection
 Imports System.Threading
+Imports DevComponents.AdvTree
 Imports DevComponents.DotNetBar.Controls
 Imports StartMenuManager
 Imports W10MPCL
@@ -13,12 +14,12 @@ Public Class JobTests
     <Fact>
     Sub J2_ListsBothStartMenus()
         LayOut()
-        Dim f As frmMain = LoadForm(), nc As DevComponents.AdvTree.NodeCollection = f.atStartMenuManager.Nodes
+        Dim f = LoadForm(), nc = f.atStartMenuManager.Nodes
         Assert.Equal({"Empty", "Tools", "Windows Accessories"}, nc.Take(3).Select(Function(n) n.Text).OrderBy(Function(s) s))
         Assert.Equal("app", nc(3).Text)
         Assert.Equal("Current User Start Menu Programs", nc(3).Cells(4).Text)
         Assert.Equal({"dir", "file", "missing", "site"}, Find(f, "Tools").Nodes.Select(Function(n) n.Text).OrderBy(Function(s) s))
-        Dim nFile As DevComponents.AdvTree.Node = Find(f, "file")
+        Dim nFile = Find(f, "file")
         Assert.True(File.Exists(nFile.Cells(1).Text))
         Assert.Equal({"/bin/sh", "-c true", "All Users Start Menu Programs", ""}, nFile.Cells.Skip(2).Select(Function(c) c.Text))
         Assert.Equal("https://example.invalid/", Find(f, "site").Cells(2).Text)
@@ -28,19 +29,19 @@ Public Class JobTests
     <Fact>
     Sub J3_FlagsBrokenShortcutsAndEmptyFolders()
         LayOut()
-        Dim f As frmMain = LoadForm()
+        Dim f = LoadForm()
         For Each strName As String In {"missing", "Empty"}
-            Dim n As DevComponents.AdvTree.Node = Find(f, strName)
+            Dim n = Find(f, strName)
             Assert.True(n.Checked) : Assert.Equal("Unknown", n.Cells(5).Text) : Assert.Equal(Color.Red, n.Style.TextColor)
         Next
         For Each strName As String In {"file", "dir", "site", "Tools", "Windows Accessories"}
-            Dim n As DevComponents.AdvTree.Node = Find(f, strName)
+            Dim n = Find(f, strName)
             Assert.False(n.Checked, strName) : Assert.Equal("", n.Cells(5).Text) : Assert.Null(n.Style)
         Next
     End Sub
 
     ' Answers the message box that the next call shows.
-    Private Sub Answer(ByVal dr As DialogResult)
+    Private Sub Answer(dr As DialogResult)
         Dim t As New Windows.Forms.Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                Dim frmBox As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(frm) frm.Modal)
@@ -52,7 +53,7 @@ Public Class JobTests
     <Fact>
     Sub J4_RemoveDeletesCheckedItemsAfterYes()
         LayOut()
-        Dim f As frmMain = LoadForm()
+        Dim f = LoadForm()
         Answer(DialogResult.No) : f.biRemove.RaiseClick()
         Assert.True(File.Exists(Path.Combine(strAU, "Tools", "missing.lnk")))
         Assert.True(Directory.Exists(Path.Combine(strAU, "Empty")))
@@ -65,10 +66,10 @@ Public Class JobTests
         Assert.Equal("Total: 1", f.liStatus.Text)
     End Sub
 
-    Private Sub Rename(ByVal f As frmMain, ByVal strName As String, ByVal strNewName As String)
+    Private Sub Rename(f As frmMain, strName As String, strNewName As String)
         f.atStartMenuManager.SelectedNode = Find(f, strName)
         f.biRename.RaiseClick()
-        Dim tbEdit As TextBox = f.atStartMenuManager.Controls.OfType(Of TextBox).Single
+        Dim tbEdit = f.atStartMenuManager.Controls.OfType(Of TextBox).Single
         tbEdit.Text = strNewName
         Run(tbEdit, "OnKeyDown", New KeyEventArgs(Keys.Enter))
     End Sub
@@ -76,7 +77,7 @@ Public Class JobTests
     <Fact>
     Sub J5_RenameKeepsTheExtension()
         LayOut()
-        Dim f As frmMain = LoadForm()
+        Dim f = LoadForm()
         Rename(f, "file", "renamed")
         Assert.True(File.Exists(Path.Combine(strAU, "Tools", "renamed.lnk")))
         Assert.True(File.Exists(Find(f, "renamed").Cells(1).Text))
@@ -88,7 +89,7 @@ Public Class JobTests
     <Fact>
     Sub J8_ExpandAll()
         LayOut()
-        Dim f As frmMain = LoadForm()
+        Dim f = LoadForm()
         f.cbiExpandAll.Checked = True
         Assert.True(AllNodes(f.atStartMenuManager.Nodes).All(Function(n) n.Expanded))
         f.cbiExpandAll.Checked = False
@@ -98,13 +99,13 @@ Public Class JobTests
     <Fact>
     Sub J9_FindSelectsTheNextMatch()
         LayOut()
-        Dim f As frmMain = LoadForm()
-        Dim tbxFind As TextBoxX = f.GetType.GetProperty("tbxFind", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)
+        Dim f = LoadForm()
+        Dim tbxFind = f.GetType.GetProperty("tbxFind", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)
         tbxFind.Text = "SS"
         Run(tbxFind, "OnKeyUp", New KeyEventArgs(Keys.Enter))
-        Dim nFirst As DevComponents.AdvTree.Node = f.atStartMenuManager.SelectedNode
+        Dim nFirst = f.atStartMenuManager.SelectedNode
         Run(tbxFind.ButtonCustom, "OnClick", EventArgs.Empty)
-        Dim nSecond As DevComponents.AdvTree.Node = f.atStartMenuManager.SelectedNode
+        Dim nSecond = f.atStartMenuManager.SelectedNode
         Assert.Equal({"missing", "Windows Accessories"}, {nFirst.Text, nSecond.Text}.OrderBy(Function(s) s))
         Assert.True(Find(f, "Tools").Expanded)
         Run(tbxFind, "OnKeyUp", New KeyEventArgs(Keys.Enter))
@@ -120,7 +121,7 @@ Public Class JobTests
         LayOut()
         isSelectMode = True
         Try
-            Dim f As frmMain = LoadForm()
+            Dim f = LoadForm()
             ' Cancelling the close keeps FormClosed's End from ending the test runner.
             AddHandler f.FormClosing, Sub(sender, e) e.Cancel = True
             Assert.True(AllNodes(f.atStartMenuManager.Nodes).All(Function(n) n.Expanded AndAlso Not n.CheckBoxVisible))
@@ -137,7 +138,7 @@ Public Class JobTests
     <Fact>
     Sub J11_OneClickTogglesAFolder()
         LayOut()
-        Dim f As frmMain = LoadForm(), nTools As DevComponents.AdvTree.Node = Find(f, "Tools")
+        Dim f = LoadForm(), nTools = Find(f, "Tools")
         Click(f, nTools, 5)
         Assert.True(nTools.Checked) : Assert.False(nTools.Expanded)
         Click(f, nTools, 60)
@@ -153,7 +154,7 @@ Public Class JobTests
     <Fact>
     Sub J12_ButtonsFollowSelectionAndChecks()
         LayOut()
-        Dim f As frmMain = LoadForm(), atTree As DevComponents.AdvTree.AdvTree = f.atStartMenuManager
+        Dim f = LoadForm(), atTree = f.atStartMenuManager
         Assert.True(f.biRemove.Enabled)
         atTree.SelectedNode = Find(f, "missing")
         Assert.True(f.biRename.Enabled) : Assert.False(f.biLaunch.Enabled) : Assert.True(f.biOpenFolder.Enabled)
@@ -170,7 +171,7 @@ Public Class JobTests
     <Fact>
     Sub J13_LanguageFileReplacesTexts()
         LayOut()
-        Dim ciUI As CultureInfo = Thread.CurrentThread.CurrentUICulture, strTitle As String = appTitle
+        Dim ciUI = Thread.CurrentThread.CurrentUICulture, strTitle = appTitle
         Try
             Thread.CurrentThread.CurrentUICulture = New CultureInfo("en-US")
             Dim f As New frmMain
@@ -193,7 +194,7 @@ Public Class JobTests
     <Fact>
     Sub J14_WindowPlaceIsSavedAndRestored()
         LayOut()
-        Dim f As frmMain = LoadForm(), strSettings As String = Path.Combine(strRoot, "cu", "W10MPCL", "Settings.ini")
+        Dim f = LoadForm(), strSettings = Path.Combine(strRoot, "cu", "W10MPCL", "Settings.ini")
         f.Bounds = New Rectangle(30, 40, 700, 500)
         File.AppendAllText(strSettings, "[Settings]" & vbLf & "FontSize=12" & vbLf)
         File.SetLastWriteTime(strSettings, New Date(2000, 1, 1))
@@ -206,7 +207,7 @@ Public Class JobTests
     <Fact>
     Sub J15_ContextMenuOffersThePanelCommands()
         LayOut()
-        Dim f As frmMain = LoadForm(), cms As ContextMenuStrip = f.atStartMenuManager.ContextMenuStrip
+        Dim f = LoadForm(), cms = f.atStartMenuManager.ContextMenuStrip
         Click(f, Find(f, "Empty"), 40, MouseButtons.Right)
         Run(cms, "OnOpening", New CancelEventArgs)
         Assert.Equal({"Rename", "Remove", "Open folder", "Launch"}, cms.Items.Cast(Of ToolStripItem).Select(Function(mi) mi.Text))
@@ -218,7 +219,7 @@ Public Class JobTests
     <Fact>
     Sub J16_MaximizedFitsVisibleColumns()
         LayOut()
-        Dim f As frmMain = LoadForm()
+        Dim f = LoadForm()
         f.WindowState = FormWindowState.Maximized
         Run(f, "frmMain_Resize", f, EventArgs.Empty)
         Assert.InRange(f.chUser.Width.Absolute, TextRenderer.MeasureText("All Users Start Menu Programs", f.Font).Width, 300)

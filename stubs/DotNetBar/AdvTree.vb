@@ -24,9 +24,9 @@ Namespace AdvTree
         Public Property LicenseKey As String
         Public Property PathSeparator As String
         Public Event SelectedIndexChanged As EventHandler
-        Public Event NodeClick(ByVal sender As Object, ByVal e As TreeNodeMouseEventArgs)
-        Public Event AfterCheck(ByVal sender As Object, ByVal e As AdvTreeCellEventArgs)
-        Public Event AfterCellEditComplete(ByVal sender As Object, ByVal e As CellEditEventArgs)
+        Public Event NodeClick(sender As Object, e As TreeNodeMouseEventArgs)
+        Public Event AfterCheck(sender As Object, e As AdvTreeCellEventArgs)
+        Public Event AfterCellEditComplete(sender As Object, e As CellEditEventArgs)
 
         Public Sub New()
             SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.ResizeRedraw Or ControlStyles.Selectable, True)
@@ -37,7 +37,7 @@ Namespace AdvTree
             Get
                 Return nSelected
             End Get
-            Set(ByVal value As Node)
+            Set(value As Node)
                 If value Is nSelected Then Return
                 nSelected = value : Invalidate()
                 RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
@@ -52,7 +52,7 @@ Namespace AdvTree
             SetExpanded(Nodes, False)
         End Sub
 
-        Private Sub SetExpanded(ByVal nc As NodeCollection, ByVal blnExpanded As Boolean)
+        Private Sub SetExpanded(nc As NodeCollection, blnExpanded As Boolean)
             For Each nNext As Node In nc
                 nNext.Expanded = blnExpanded
                 SetExpanded(nNext.Nodes, blnExpanded)
@@ -70,60 +70,60 @@ Namespace AdvTree
             Return lRows
         End Function
 
-        Private Sub AddRows(ByVal nc As NodeCollection, ByVal lRows As List(Of Node))
+        Private Sub AddRows(nc As NodeCollection, lRows As List(Of Node))
             For Each nNext As Node In nc
                 lRows.Add(nNext)
                 If nNext.Expanded Then AddRows(nNext.Nodes, lRows)
             Next
         End Sub
 
-        Private Function ColumnLeft(ByVal iColumn As Integer) As Integer
+        Private Function ColumnLeft(iColumn As Integer) As Integer
             Return Columns.Take(iColumn).Where(Function(ch) ch.Visible).Sum(Function(ch) ch.Width.Absolute)
         End Function
 
-        Private Function Level(ByVal n As Node) As Integer
+        Private Function Level(n As Node) As Integer
             Return If(n.Parent Is Nothing, 0, Level(n.Parent) + 1)
         End Function
 
         ' Where a node's name starts within the first column: after its indent, checkbox and image.
-        Private Function TextOffset(ByVal n As Node) As Integer
+        Private Function TextOffset(n As Node) As Integer
             Return (Level(n) + 1) * Indent + If(n.CheckBoxVisible, 18, 0) + If(n.Image Is Nothing, 0, n.Image.Width + 2)
         End Function
 
         ' The first cell spans the checkbox, image and name, from the end of the indent to the column's edge.
-        Private Function CellBounds(ByVal n As Node, ByVal iCell As Integer, ByVal iRow As Integer) As Rectangle
+        Private Function CellBounds(n As Node, iCell As Integer, iRow As Integer) As Rectangle
             Dim rCell As New Rectangle(ColumnLeft(iCell) + AutoScrollPosition.X, (iRow + 1) * iRowHeight + AutoScrollPosition.Y, Columns(iCell).Width.Absolute, iRowHeight)
             If iCell = 0 Then rCell.X += (Level(n) + 1) * Indent : rCell.Width -= (Level(n) + 1) * Indent
             Return rCell
         End Function
 
-        Friend Function GetCellBounds(ByVal c As Cell) As Rectangle
+        Friend Function GetCellBounds(c As Cell) As Rectangle
             Dim lRows As List(Of Node) = VisibleRows()
             Return CellBounds(c.Parent, c.Parent.Cells.IndexOf(c), lRows.IndexOf(c.Parent))
         End Function
 
-        Friend Function MeasureColumn(ByVal iColumn As Integer) As Integer
+        Friend Function MeasureColumn(iColumn As Integer) As Integer
             Dim iHeader As Integer = TextRenderer.MeasureText(Columns(iColumn).Text, Font).Width
             Return VisibleRows().Where(Function(n) n.Cells.Count > iColumn).Select(Function(n) If(iColumn = 0, TextOffset(n), 0) + TextRenderer.MeasureText(n.Cells(iColumn).Text, Font).Width).Concat({iHeader}).Max() + 8
         End Function
 
-        Friend Sub ScrollTo(ByVal n As Node)
+        Friend Sub ScrollTo(n As Node)
             Dim lRows As List(Of Node) = VisibleRows()
             Dim y As Integer = (lRows.IndexOf(n) + 1) * iRowHeight + AutoScrollPosition.Y
             If y < iRowHeight OrElse y + iRowHeight > ClientSize.Height Then AutoScrollPosition = New Point(-AutoScrollPosition.X, y - AutoScrollPosition.Y - iRowHeight)
         End Sub
 
-        Friend Sub OnAfterCheck(ByVal n As Node)
+        Friend Sub OnAfterCheck(n As Node)
             Invalidate()
             RaiseEvent AfterCheck(Me, New AdvTreeCellEventArgs)
         End Sub
 
-        Protected Overrides Sub OnScroll(ByVal se As ScrollEventArgs)
+        Protected Overrides Sub OnScroll(se As ScrollEventArgs)
             MyBase.OnScroll(se)
             Invalidate()
         End Sub
 
-        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
             Dim g As Graphics = e.Graphics, lRows As List(Of Node) = VisibleRows()
             g.Clear(BackColor)
             For iRow As Integer = 0 To lRows.Count - 1
@@ -152,7 +152,7 @@ Namespace AdvTree
 
         ' A click on the sign left of a node opens or closes it; any other click selects the node, and a left click
         ' then ticks or clears its checkbox when it hits one and raises NodeClick.
-        Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+        Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             Focus()
             Dim lRows As List(Of Node) = VisibleRows()
             Dim iRow As Integer = (e.Y - AutoScrollPosition.Y) \ iRowHeight - 1
@@ -171,7 +171,7 @@ Namespace AdvTree
             MyBase.OnMouseDown(e)
         End Sub
 
-        Friend Sub BeginEdit(ByVal n As Node)
+        Friend Sub BeginEdit(n As Node)
             Dim rCell As Rectangle = n.Cells(0).Bounds
             Dim x As Integer = ColumnLeft(0) + AutoScrollPosition.X + TextOffset(n)
             tbEdit = New TextBox With {.Text = n.Text, .Tag = n, .Bounds = New Rectangle(x, rCell.Y, rCell.Right - x, rCell.Height)}
@@ -179,15 +179,15 @@ Namespace AdvTree
         End Sub
 
         ' Enter or leaving the box commits the new name; Escape drops it.
-        Private Sub tbEdit_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles tbEdit.KeyDown
+        Private Sub tbEdit_KeyDown(sender As Object, e As KeyEventArgs) Handles tbEdit.KeyDown
             If e.KeyCode = Keys.Enter OrElse e.KeyCode = Keys.Escape Then EndEdit(e.KeyCode = Keys.Enter)
         End Sub
 
-        Private Sub tbEdit_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles tbEdit.LostFocus
+        Private Sub tbEdit_LostFocus(sender As Object, e As EventArgs) Handles tbEdit.LostFocus
             EndEdit(True)
         End Sub
 
-        Private Sub EndEdit(ByVal blnCommit As Boolean)
+        Private Sub EndEdit(blnCommit As Boolean)
             Dim tbDone As TextBox = tbEdit
             If tbDone Is Nothing Then Return
             tbEdit = Nothing
@@ -217,7 +217,7 @@ Namespace AdvTree
             Get
                 Return blnVisible
             End Get
-            Set(ByVal value As Boolean)
+            Set(value As Boolean)
                 blnVisible = value
                 If atOwner IsNot Nothing Then atOwner.Invalidate()
             End Set
@@ -238,11 +238,11 @@ Namespace AdvTree
         Inherits Collection(Of ColumnHeader)
         Private ReadOnly atOwner As AdvTree
 
-        Friend Sub New(ByVal tree As AdvTree)
+        Friend Sub New(tree As AdvTree)
             atOwner = tree
         End Sub
 
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As ColumnHeader)
+        Protected Overrides Sub InsertItem(index As Integer, item As ColumnHeader)
             item.atOwner = atOwner
             MyBase.InsertItem(index, item)
         End Sub
@@ -257,7 +257,7 @@ Namespace AdvTree
         Public ReadOnly Property Node As Node
         Public ReadOnly Property X As Integer
 
-        Public Sub New(ByVal node As Node, ByVal x As Integer)
+        Public Sub New(node As Node, x As Integer)
             Me.Node = node : Me.X = x
         End Sub
     End Class
@@ -270,7 +270,7 @@ Namespace AdvTree
         Inherits EventArgs
         Public ReadOnly Property Cell As Cell
 
-        Public Sub New(ByVal cell As Cell)
+        Public Sub New(cell As Cell)
             Me.Cell = cell
         End Sub
     End Class

@@ -1,85 +1,41 @@
-' Stand-in for DotNetBar (DevComponents.DotNetBar): the button panel, the status bar and their items, shown as
-' plain Windows Forms controls laid out top to bottom.
+' Stand-in for DotNetBar (DevComponents.DotNetBar): the button panel, the status bar and their items, as plain
+' Windows Forms controls laid out top to bottom.
 Imports System.ComponentModel
 
 Namespace DotNetBar
-    Public Class BaseItem
-        Inherits Component
-        Friend Host As Control
-        Public Property Name As String
-        Public Property BeginGroup As Boolean
-        Public Property Stretch As Boolean
-
-        Public Property Text As String
-            Get
-                Return Host.Text
-            End Get
-            Set(ByVal value As String)
-                Host.Text = value
-            End Set
-        End Property
-
-        Public Property Enabled As Boolean
-            Get
-                Return Host.Enabled
-            End Get
-            Set(ByVal value As Boolean)
-                Host.Enabled = value
-            End Set
-        End Property
-    End Class
+    ' What a panel or bar holds: a control, or a ControlContainerItem that hosts one.
+    Public Interface BaseItem
+    End Interface
 
     Public Class LabelItem
-        Inherits BaseItem
-
-        Public Sub New()
-            Host = New Label With {.AutoSize = True}
-        End Sub
+        Inherits Label
+        Implements BaseItem
+        Public Property Stretch As Boolean
     End Class
 
     Public Class ButtonItem
-        Inherits BaseItem
-        Private WithEvents btnHost As New Button With {.TextAlign = ContentAlignment.MiddleLeft, .ImageAlign = ContentAlignment.MiddleLeft, .TextImageRelation = TextImageRelation.ImageBeforeText}
-        Public Event Click As EventHandler
+        Inherits Button
+        Implements BaseItem
+        Public Property BeginGroup As Boolean
         Public Property ButtonStyle As eButtonStyle
 
         Public Sub New()
-            Host = btnHost
+            TextAlign = ContentAlignment.MiddleLeft : TextImageRelation = TextImageRelation.ImageBeforeText
         End Sub
 
-        Public Property Image As Image
-            Get
-                Return btnHost.Image
-            End Get
-            Set(ByVal value As Image)
-                btnHost.Image = value
-            End Set
-        End Property
-
-        Public Sub RaiseClick() Handles btnHost.Click
-            RaiseEvent Click(Me, EventArgs.Empty)
+        Public Sub RaiseClick()
+            OnClick(EventArgs.Empty)
         End Sub
     End Class
 
     Public Class CheckBoxItem
-        Inherits BaseItem
-        Private WithEvents chkHost As New CheckBox
-        Public Event CheckedChanged(ByVal sender As Object, ByVal e As CheckBoxChangeEventArgs)
+        Inherits CheckBox
+        Implements BaseItem
+        Public Property BeginGroup As Boolean
+        Public Shadows Event CheckedChanged(sender As Object, e As CheckBoxChangeEventArgs)
 
-        Public Sub New()
-            Host = chkHost
-        End Sub
-
-        Public Property Checked As Boolean
-            Get
-                Return chkHost.Checked
-            End Get
-            Set(ByVal value As Boolean)
-                chkHost.Checked = value
-            End Set
-        End Property
-
-        Private Sub chkHost_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkHost.CheckedChanged
+        Protected Overrides Sub OnCheckedChanged(e As EventArgs)
+            MyBase.OnCheckedChanged(e)
             RaiseEvent CheckedChanged(Me, New CheckBoxChangeEventArgs)
         End Sub
     End Class
@@ -89,19 +45,13 @@ Namespace DotNetBar
     End Class
 
     Public Class ControlContainerItem
-        Inherits BaseItem
+        Inherits Component
+        Implements BaseItem
+        Public Property Name As String
         Public Property AllowItemResize As Boolean
         Public Property ItemAlignment As eItemAlignment
         Public Property MenuVisibility As eMenuVisibility
-
         Public Property Control As Windows.Forms.Control
-            Get
-                Return Host
-            End Get
-            Set(ByVal value As Windows.Forms.Control)
-                Host = value
-            End Set
-        End Property
     End Class
 
     Public Class ItemPanel
@@ -115,14 +65,13 @@ Namespace DotNetBar
         Public Property LicenseKey As String
         Public Property ReserveLeftSpace As Boolean
 
-        Protected Overrides Sub OnLayout(ByVal levent As LayoutEventArgs)
+        Protected Overrides Sub OnLayout(levent As LayoutEventArgs)
             Dim y As Integer = ItemSpacing
             For Each biNext As BaseItem In Items
-                If biNext.Host Is Nothing Then Continue For
-                If biNext.Host.Parent IsNot Me Then Controls.Add(biNext.Host)
-                If biNext.BeginGroup Then y += ItemSpacing * 2
-                biNext.Host.SetBounds(ItemSpacing * 2, y, Width - ItemSpacing * 4, biNext.Host.Height)
-                y += biNext.Host.Height + ItemSpacing
+                Dim ctl As Control = If(TryCast(biNext, Control), CType(biNext, ControlContainerItem).Control)
+                If ctl.Parent IsNot Me Then Controls.Add(ctl)
+                ctl.SetBounds(ItemSpacing * 2, y, Width - ItemSpacing * 4, ctl.Height)
+                y += ctl.Height + ItemSpacing
             Next
             MyBase.OnLayout(levent)
         End Sub

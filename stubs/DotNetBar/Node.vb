@@ -5,40 +5,32 @@ Imports DevComponents.DotNetBar
 Namespace AdvTree
     Public Class Node
         Friend atRoot As AdvTree
-        Private nParent As Node
         Private blnChecked, blnExpanded As Boolean
-        Public ReadOnly Property Cells As New CellCollection(Me)
+        Public ReadOnly Property Cells As New List(Of Cell)
         Public ReadOnly Property Nodes As New NodeCollection(Nothing, Me)
         Public Property Tag As Object
         Public Property Image As Image
         Public Property CheckBoxVisible As Boolean
         Public Property Style As ElementStyle
 
-        Public Sub New(ByVal text As String)
-            Cells.Add(New Cell(text))
+        Public Sub New(text As String)
+            Cells.Add(New Cell(text) With {.Parent = Me})
         End Sub
 
         Public Property Text As String
             Get
                 Return Cells(0).Text
             End Get
-            Set(ByVal value As String)
+            Set(value As String)
                 Cells(0).Text = value
             End Set
         End Property
 
         Public Property Parent As Node
-            Get
-                Return nParent
-            End Get
-            Friend Set(ByVal value As Node)
-                nParent = value
-            End Set
-        End Property
 
         Friend ReadOnly Property TreeControl As AdvTree
             Get
-                Return If(nParent Is Nothing, atRoot, nParent.TreeControl)
+                Return If(Parent Is Nothing, atRoot, Parent.TreeControl)
             End Get
         End Property
 
@@ -52,7 +44,7 @@ Namespace AdvTree
             Get
                 Return blnChecked
             End Get
-            Set(ByVal value As Boolean)
+            Set(value As Boolean)
                 If value = blnChecked Then Return
                 blnChecked = value
                 If TreeControl IsNot Nothing Then TreeControl.OnAfterCheck(Me)
@@ -63,7 +55,7 @@ Namespace AdvTree
             Get
                 Return blnExpanded
             End Get
-            Set(ByVal value As Boolean)
+            Set(value As Boolean)
                 blnExpanded = value
                 If TreeControl IsNot Nothing Then TreeControl.Invalidate()
             End Set
@@ -83,28 +75,18 @@ Namespace AdvTree
 
         ''' <summary>Expands every parent of the node and scrolls the tree to it.</summary>
         Public Sub EnsureVisible()
-            If nParent IsNot Nothing Then nParent.Expand() : nParent.EnsureVisible()
+            If Parent IsNot Nothing Then Parent.Expand() : Parent.EnsureVisible()
             If TreeControl IsNot Nothing Then TreeControl.ScrollTo(Me)
         End Sub
     End Class
 
     Public Class Cell
-        Private strText As String
+        Public Property Text As String
         Public Property Parent As Node
 
-        Public Sub New(ByVal text As String)
-            strText = text
+        Public Sub New(text As String)
+            Me.Text = text
         End Sub
-
-        Public Property Text As String
-            Get
-                Return strText
-            End Get
-            Set(ByVal value As String)
-                strText = value
-                If Parent IsNot Nothing AndAlso Parent.TreeControl IsNot Nothing Then Parent.TreeControl.Invalidate()
-            End Set
-        End Property
 
         Public ReadOnly Property Bounds As Rectangle
             Get
@@ -113,30 +95,16 @@ Namespace AdvTree
         End Property
     End Class
 
-    Public Class CellCollection
-        Inherits Collection(Of Cell)
-        Private ReadOnly nOwner As Node
-
-        Friend Sub New(ByVal owner As Node)
-            nOwner = owner
-        End Sub
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As Cell)
-            item.Parent = nOwner
-            MyBase.InsertItem(index, item)
-        End Sub
-    End Class
-
     Public Class NodeCollection
         Inherits Collection(Of Node)
         Private ReadOnly atOwner As AdvTree
         Private ReadOnly nOwner As Node
 
-        Friend Sub New(ByVal tree As AdvTree, ByVal owner As Node)
+        Friend Sub New(tree As AdvTree, owner As Node)
             atOwner = tree : nOwner = owner
         End Sub
 
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As Node)
+        Protected Overrides Sub InsertItem(index As Integer, item As Node)
             item.atRoot = atOwner : item.Parent = nOwner
             MyBase.InsertItem(index, item)
             If item.TreeControl IsNot Nothing Then item.TreeControl.Invalidate()

@@ -39,7 +39,7 @@ Namespace DotNetBar
         Private Shared sfFactor As New SizeF(1, 1)
         Public Shared Property AutoScaleImages As Boolean = True
 
-        Public Shared Sub SetScaling(ByVal factor As SizeF)
+        Public Shared Sub SetScaling(factor As SizeF)
             sfFactor = factor
         End Sub
     End Class

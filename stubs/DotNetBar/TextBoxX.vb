@@ -19,17 +19,17 @@ Namespace DotNetBar.Controls
             Get
                 Return lblWatermark.Text
             End Get
-            Set(ByVal value As String)
+            Set(value As String)
                 lblWatermark.Text = value
             End Set
         End Property
 
-        Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
+        Protected Overrides Sub OnTextChanged(e As EventArgs)
             lblWatermark.Visible = (Text = "")
             MyBase.OnTextChanged(e)
         End Sub
 
-        Private Sub lblWatermark_Click(ByVal sender As Object, ByVal e As EventArgs) Handles lblWatermark.Click
+        Private Sub lblWatermark_Click(sender As Object, e As EventArgs) Handles lblWatermark.Click
             Focus()
         End Sub
     End Class
@@ -41,7 +41,7 @@ Namespace DotNetBar.Controls
             Get
                 Return Text
             End Get
-            Set(ByVal value As String)
+            Set(value As String)
                 Text = value
             End Set
         End Property
@@ -50,7 +50,7 @@ Namespace DotNetBar.Controls
             Get
                 Return ForeColor
             End Get
-            Set(ByVal value As Color)
+            Set(value As Color)
                 ForeColor = value
             End Set
         End Property

@@ -7,12 +7,12 @@ Public Class MyClsIcon
         Small = 16
     End Enum
 
-    Public Shared Function GetImageFromMyDLLByDPI(ByVal iIndex As Integer, ByVal iSize As Integer) As Image
+    Public Shared Function GetImageFromMyDLLByDPI(iIndex As Integer, iSize As Integer) As Image
         Dim iScaled As Integer = CInt(iSize * DPI.GetDPIScale)
         Return New Bitmap(iScaled, iScaled)
     End Function
 
-    Public Shared Function GetFileFolderDefaultIcon(ByVal strPath As String, ByVal isSize As IconSize) As Icon
+    Public Shared Function GetFileFolderDefaultIcon(strPath As String, isSize As IconSize) As Icon
         Return Icon.FromHandle(New Bitmap(isSize, isSize).GetHicon())
     End Function
 End Class
@@ -25,22 +25,22 @@ Public Class DPI
         End Using
     End Function
 
-    Public Shared Sub SetAdvTreeColumnWidth(ByVal tree As AdvTree)
+    Public Shared Sub SetAdvTreeColumnWidth(tree As AdvTree)
         For Each ch As ColumnHeader In tree.Columns
             ch.Width.Absolute = CInt(ch.Width.Absolute * GetDPIScale())
         Next
     End Sub
 
-    Public Shared Sub SetAdvTreeNodeSpacing(ByVal tree As AdvTree)
+    Public Shared Sub SetAdvTreeNodeSpacing(tree As AdvTree)
         tree.NodeSpacing = CInt(tree.NodeSpacing * GetDPIScale())
     End Sub
 
-    Public Shared Sub SetItemPanelSpacing(ByVal panel As ItemPanel, ByVal blnHorizontal As Boolean)
+    Public Shared Sub SetItemPanelSpacing(panel As ItemPanel, blnHorizontal As Boolean)
         panel.ItemSpacing = CInt(panel.ItemSpacing * GetDPIScale())
     End Sub
 
     ''' <summary>A row is as tall as its node's image: scales the image to the DPI.</summary>
-    Public Shared Sub SetAdvTreeNodeHeight(ByVal n As Node)
+    Public Shared Sub SetAdvTreeNodeHeight(n As Node)
         Dim iSize As Integer = CInt(16 * GetDPIScale())
         If n.Image IsNot Nothing AndAlso n.Image.Height <> iSize Then n.Image = New Bitmap(n.Image, iSize, iSize)
     End Sub

@@ -8,7 +8,7 @@ Public Class ShellShortcut
 
     ''' <summary>Reads the target and arguments from the .lnk file's own bytes (the binary shell link format): the
     ''' link info's local base path and common path suffix, and the string data's command line arguments.</summary>
-    Public Sub New(ByVal strLinkFile As String)
+    Public Sub New(strLinkFile As String)
         Dim b() As Byte = File.ReadAllBytes(strLinkFile)
         Dim iFlags As Integer = BitConverter.ToInt32(b, &H14)
         Dim i As Integer = &H4C
@@ -27,23 +27,23 @@ Public Class ShellShortcut
         Next
     End Sub
 
-    Private Shared Function AnsiString(ByVal b() As Byte, ByVal iStart As Integer) As String
+    Private Shared Function AnsiString(b() As Byte, iStart As Integer) As String
         Return Encoding.Default.GetString(b, iStart, Array.IndexOf(b, CByte(0), iStart) - iStart)
     End Function
 End Class
 
 Public Class Shortcut
-    Public Shared Function GetShortcutDisplayName(ByVal strPath As String, ByVal blnWithExtension As Boolean) As String
+    Public Shared Function GetShortcutDisplayName(strPath As String, blnWithExtension As Boolean) As String
         Return If(blnWithExtension, Path.GetFileName(strPath), Path.GetFileNameWithoutExtension(strPath))
     End Function
 End Class
 
 Public Class FileDirectoryInfo
-    Public Shared Function GetFileFolderDisplayName(ByVal strPath As String) As String
+    Public Shared Function GetFileFolderDisplayName(strPath As String) As String
         Return Path.GetFileName(strPath.TrimEnd(Path.DirectorySeparatorChar, "\"c))
     End Function
 
-    Public Shared Function IsFolderNoFile(ByVal strPath As String) As Boolean
+    Public Shared Function IsFolderNoFile(strPath As String) As Boolean
         Return Directory.Exists(strPath)
     End Function
 End Class
@@ -51,7 +51,7 @@ End Class
 Public Class FileOperate
     ''' <summary>Deletes a file, or a folder with all it holds, permanently (there is no shell here to show
     ''' progress, so blnShowUI changes nothing).</summary>
-    Public Shared Sub ShellDirectDelete(ByVal strPath As String, ByVal blnShowUI As Boolean)
+    Public Shared Sub ShellDirectDelete(strPath As String, blnShowUI As Boolean)
         If Directory.Exists(strPath) Then Directory.Delete(strPath, True) Else File.Delete(strPath)
     End Sub
 End Class

@@ -18,30 +18,30 @@ Public Class MultiLanguage
         End Get
     End Property
 
-    Private Shared Function LanguageFile(ByVal strName As String) As String
+    Private Shared Function LanguageFile(strName As String) As String
         Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Language", strName & ".ini")
     End Function
 
     ' A text that the file lacks stays as it is.
-    Private Shared Function GetLangText(ByVal iID As Integer, ByVal strText As String) As String
+    Private Shared Function GetLangText(iID As Integer, strText As String) As String
         Dim strLang As String = MyClsAccessINI.INIRead(LanguageFile(CurrentLanguage), "Lang", iID.ToString)
         Return If(strLang = "", strText, strLang)
     End Function
 
-    Public Shared Function AssemblyTitleUpdateLangText(ByVal iID As Integer) As String
+    Public Shared Function AssemblyTitleUpdateLangText(iID As Integer) As String
         Dim atTitle As AssemblyTitleAttribute = Attribute.GetCustomAttribute(Assembly.GetCallingAssembly(), GetType(AssemblyTitleAttribute))
         Return GetLangText(iID, If(atTitle Is Nothing, "", atTitle.Title))
     End Function
 
-    Public Shared Sub ComponentUpdateLangText(ByVal objComponent As Object, ByVal iID As Integer)
+    Public Shared Sub ComponentUpdateLangText(objComponent As Object, iID As Integer)
         objComponent.Text = GetLangText(iID, objComponent.Text)
     End Sub
 
-    Public Shared Sub TextBoxXWatermarkUpdateLangText(ByVal tbx As DevComponents.DotNetBar.Controls.TextBoxX, ByVal iID As Integer)
+    Public Shared Sub TextBoxXWatermarkUpdateLangText(tbx As DevComponents.DotNetBar.Controls.TextBoxX, iID As Integer)
         tbx.WatermarkText = GetLangText(iID, tbx.WatermarkText)
     End Sub
 
-    Public Shared Sub StringUpdateLangText(ByRef strText As String, ByVal iID As Integer)
+    Public Shared Sub StringUpdateLangText(ByRef strText As String, iID As Integer)
         strText = GetLangText(iID, strText)
     End Sub
 End Class

@@ -11,12 +11,12 @@ Public Class SetAdvTree
         End Get
     End Property
 
-    Public Shared Sub SetNodeAsCriticalElementStyle(ByVal n As Node)
+    Public Shared Sub SetNodeAsCriticalElementStyle(n As Node)
         n.Style = New ElementStyle With {.TextColor = Color.Red}
     End Sub
 
     ''' <summary>Counts the checked nodes whose checkbox shows, at every level.</summary>
-    Public Shared Function GetCheckedVisibleNodeCount(ByVal nc As NodeCollection) As Integer
+    Public Shared Function GetCheckedVisibleNodeCount(nc As NodeCollection) As Integer
         Dim iCount As Integer
         For Each n As Node In nc
             If n.Checked AndAlso n.CheckBoxVisible Then iCount += 1
@@ -28,7 +28,7 @@ Public Class SetAdvTree
     ''' <summary>Selects the next node after the last match whose given cells hold the box's text, in any case,
     ''' starting again from the top after the last one. The last four values are taken as callers pass them; this
     ''' stand-in has no use for them.</summary>
-    Public Shared Sub SearchAdvTree(ByVal tree As AdvTree, ByVal tbx As TextBoxX, ByVal bColumns() As Byte, ByVal blnShowFound As Boolean, ByVal objUnused1 As Object, ByVal objUnused2 As Object, ByVal iUnused1 As Integer, ByVal iUnused2 As Integer)
+    Public Shared Sub SearchAdvTree(tree As AdvTree, tbx As TextBoxX, bColumns() As Byte, blnShowFound As Boolean, objUnused1 As Object, objUnused2 As Object, iUnused1 As Integer, iUnused2 As Integer)
         Dim lAll As New List(Of Node)
         AddAll(tree.Nodes, lAll)
         ' The box's Tag keeps the last match; ResetSearch clears it.
@@ -43,13 +43,13 @@ Public Class SetAdvTree
         Next
     End Sub
 
-    Private Shared Sub AddAll(ByVal nc As NodeCollection, ByVal lAll As List(Of Node))
+    Private Shared Sub AddAll(nc As NodeCollection, lAll As List(Of Node))
         For Each n As Node In nc
             lAll.Add(n) : AddAll(n.Nodes, lAll)
         Next
     End Sub
 
-    Public Shared Sub ResetSearch(ByVal tbx As TextBoxX)
+    Public Shared Sub ResetSearch(tbx As TextBoxX)
         tbx.Tag = Nothing
     End Sub
 End Class
@@ -60,7 +60,7 @@ Public Class CreateDevContextMenu
     Private ReadOnly biNeedNode() As ButtonItem
 
     ''' <summary>biItemsCheck: the buttons that act on the selected node, offered only while one is selected.</summary>
-    Public Sub New(ByVal tree As AdvTree, ByVal panel As ItemPanel, ByVal objUnused As Object, ByVal biItemsCheck() As ButtonItem)
+    Public Sub New(tree As AdvTree, panel As ItemPanel, objUnused As Object, biItemsCheck() As ButtonItem)
         Me.tree = tree : Me.panel = panel : biNeedNode = biItemsCheck
     End Sub
 
