@@ -110,7 +110,6 @@ Public Class JobTests
         Assert.True(Find(f, "Tools").Expanded)
         Run(tbxFind, "OnKeyUp", New KeyEventArgs(Keys.Enter))
         Assert.Same(nFirst, f.atStartMenuManager.SelectedNode)
-        Run(tbxFind, "OnKeyUp", New KeyEventArgs(Keys.Enter))
         tbxFind.Text = "ss"
         Run(tbxFind, "OnKeyUp", New KeyEventArgs(Keys.Enter))
         Assert.Same(nFirst, f.atStartMenuManager.SelectedNode)
