@@ -207,21 +207,12 @@ Namespace AdvTree
     End Class
 
     Public Class ColumnHeader
-        Private blnVisible As Boolean = True
         Friend atOwner As AdvTree
         Public Property Name As String
         Public Property Text As String
         Public ReadOnly Property Width As New ColumnWidth
 
-        Public Property Visible As Boolean
-            Get
-                Return blnVisible
-            End Get
-            Set(value As Boolean)
-                blnVisible = value
-                If atOwner IsNot Nothing Then atOwner.Invalidate()
-            End Set
-        End Property
+        Public Property Visible As Boolean = True
 
         ''' <summary>Fits the column to its widest text on show.</summary>
         Public Sub AutoSize()

@@ -20,7 +20,7 @@ Namespace DotNetBar
         Public Property ButtonStyle As eButtonStyle
 
         Public Sub New()
-            TextAlign = ContentAlignment.MiddleLeft : TextImageRelation = TextImageRelation.ImageBeforeText
+            TextAlign = ContentAlignment.MiddleLeft : ImageAlign = ContentAlignment.MiddleLeft : TextImageRelation = TextImageRelation.ImageBeforeText
         End Sub
 
         Public Sub RaiseClick()
