@@ -113,13 +113,19 @@ Namespace AdvTree
             If y < iRowHeight OrElse y + iRowHeight > ClientSize.Height Then AutoScrollPosition = New Point(-AutoScrollPosition.X, y - AutoScrollPosition.Y - iRowHeight)
         End Sub
 
-        Friend Sub OnAfterCheck(n As Node)
+        Friend Sub OnAfterCheck()
             Invalidate()
             RaiseEvent AfterCheck(Me, New AdvTreeCellEventArgs)
         End Sub
 
+        ' Scrolling moves the drawn rows and the header with them: all is drawn again.
         Protected Overrides Sub OnScroll(se As ScrollEventArgs)
             MyBase.OnScroll(se)
+            Invalidate()
+        End Sub
+
+        Protected Overrides Sub OnMouseWheel(e As MouseEventArgs)
+            MyBase.OnMouseWheel(e)
             Invalidate()
         End Sub
 

@@ -47,7 +47,7 @@ Namespace AdvTree
             Set(value As Boolean)
                 If value = blnChecked Then Return
                 blnChecked = value
-                If TreeControl IsNot Nothing Then TreeControl.OnAfterCheck(Me)
+                If TreeControl IsNot Nothing Then TreeControl.OnAfterCheck()
             End Set
         End Property
 
