@@ -90,7 +90,7 @@ Namespace AdvTree
 
         Public ReadOnly Property Bounds As Rectangle
             Get
-                Return If(Parent.TreeControl Is Nothing, Rectangle.Empty, Parent.TreeControl.GetCellBounds(Me))
+                Return Parent.TreeControl.GetCellBounds(Me)
             End Get
         End Property
     End Class

@@ -40,7 +40,7 @@ End Class
 
 Public Class FileDirectoryInfo
     Public Shared Function GetFileFolderDisplayName(strPath As String) As String
-        Return Path.GetFileName(strPath.TrimEnd(Path.DirectorySeparatorChar, "\"c))
+        Return Path.GetFileName(strPath)
     End Function
 
     Public Shared Function IsFolderNoFile(strPath As String) As Boolean
