@@ -213,7 +213,11 @@ Public Class frmMain
                     ' nor searched for empty subfolders.
                     Case "programs", "windows powershell", "windows accessories"
                     Case Else
-                        If nf.HasChildNodes = False Then
+                        ' A folder is flagged only when it holds nothing on disk, so files that are
+                        ' not listed, and a folder that cannot be read, are not removed.
+                        Dim blnEmpty As Boolean = False
+                        Try : blnEmpty = Not nf.HasChildNodes AndAlso Directory.GetFileSystemEntries(nf.Cells(1).Text).Length = 0 : Catch : End Try
+                        If blnEmpty Then
                             ' str1 is written here and compared in SetControlStatus. MultiLanguage
                             ' runs before GetItems, so both sides see the same localized text.
                             nf.Cells(5).Text = str1

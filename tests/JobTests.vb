@@ -29,12 +29,14 @@ Public Class JobTests
     <Fact>
     Sub J3_FlagsBrokenShortcutsAndEmptyFolders()
         LayOut()
+        ' A folder holding only files that are not listed is not empty.
+        File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(strAU, "Docs")).FullName, "help.url"), "")
         Dim f = LoadForm()
         For Each strName As String In {"missing", "Empty"}
             Dim n = Find(f, strName)
             Assert.True(n.Checked) : Assert.Equal("Unknown", n.Cells(5).Text) : Assert.Equal(Color.Red, n.Style.TextColor)
         Next
-        For Each strName As String In {"file", "dir", "site", "Tools", "Windows Accessories"}
+        For Each strName As String In {"file", "dir", "site", "Tools", "Windows Accessories", "Docs"}
             Dim n = Find(f, strName)
             Assert.False(n.Checked, strName) : Assert.Equal("", n.Cells(5).Text) : Assert.Null(n.Style)
         Next
