@@ -342,7 +342,7 @@ Public Class frmMain
                 Dim strExtension As String = Path.GetExtension(strTemp)
                 ' The original extension is kept, so the edit changes only the name. Cells(1) is
                 ' updated so later actions use the new path. If the rename throws, Cells(1) keeps
-                ' the old path.
+                ' the old path and the old name is put back.
                 strNewPath = strDirectory & "\" & nf.Text & strExtension
                 My.Computer.FileSystem.RenameFile(strTemp, nf.Text & strExtension)
                 nf.Cells(1).Text = strNewPath
@@ -350,9 +350,22 @@ Public Class frmMain
                 strNewPath = Path.GetDirectoryName(strTemp) & "\" & nf.Text
                 My.Computer.FileSystem.RenameDirectory(strTemp, nf.Text)
                 nf.Cells(1).Text = strNewPath
+                SetChildPaths(nf.Nodes, strTemp, strNewPath)
             End If
         Catch ex As Exception
+            Dim nf As DevComponents.AdvTree.Node = e.Cell.Parent
+            If nf.Tag = "Item" Then nf.Text = W10MPCL.Shortcut.GetShortcutDisplayName(nf.Cells(1).Text, False) Else nf.Text = FileDirectoryInfo.GetFileFolderDisplayName(nf.Cells(1).Text)
+            MessageBox.Show(ex.Message)
         End Try
+    End Sub
+
+    ' The paths of a renamed folder's descendants start with its old path, which is swapped for
+    ' the new one.
+    Private Sub SetChildPaths(ByVal objNC As DevComponents.AdvTree.NodeCollection, ByVal strOldPath As String, ByVal strNewPath As String)
+        For Each nf As DevComponents.AdvTree.Node In objNC
+            nf.Cells(1).Text = strNewPath & nf.Cells(1).Text.Substring(strOldPath.Length)
+            SetChildPaths(nf.Nodes, strOldPath, strNewPath)
+        Next
     End Sub
 
     Private Sub atStartMenuManager_SelectedIndexChanged(sender As Object, e As EventArgs) Handles atStartMenuManager.SelectedIndexChanged

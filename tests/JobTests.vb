@@ -86,6 +86,7 @@ Public Class JobTests
         Rename(f, "Tools", "Apps")
         Assert.True(Directory.Exists(Path.Combine(strAU, "Apps")))
         Assert.True(Directory.Exists(Find(f, "Apps").Cells(1).Text))
+        Assert.True(File.Exists(Find(f, "renamed").Cells(1).Text))
     End Sub
 
     <Fact>
