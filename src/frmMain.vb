@@ -10,11 +10,11 @@ Public Class frmMain
     Private cuStartMenuPrograms As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Microsoft\Windows\Start Menu\Programs"
     Private auStartMenuPrograms As String = KnownFolder.Folder_ProgramData & "\Microsoft\Windows\Start Menu\Programs"
 
-    Private str1 As String = "Unknown"
-    Private str2 As String = "Are you sure you want to delete the selected item(s)? These items will be deleted permanently."
-    Private str3 As String = "Total:"
-    Private str4 As String = "All Users Start Menu Programs"
-    Private str5 As String = "Current User Start Menu Programs"
+    Private strUnknown As String = "Unknown"
+    Private strDeleteConfirm As String = "Are you sure you want to delete the selected item(s)? These items will be deleted permanently."
+    Private strTotal As String = "Total:"
+    Private strAllUsersPrograms As String = "All Users Start Menu Programs"
+    Private strCurrentUserPrograms As String = "Current User Start Menu Programs"
 
 
     Protected Overrides Sub ScaleControl(ByVal factor As SizeF, ByVal specified As BoundsSpecified)
@@ -64,10 +64,10 @@ Public Class frmMain
         atStartMenuManager.Nodes.Clear()
 
         ' All-users items are listed before current-user items. Column 4 tells them apart.
-        GetAllItems(auStartMenuPrograms, atStartMenuManager.Nodes, True, str4)
-        GetAllItems(cuStartMenuPrograms, atStartMenuManager.Nodes, True, str5)
+        GetAllItems(auStartMenuPrograms, atStartMenuManager.Nodes, True, strAllUsersPrograms)
+        GetAllItems(cuStartMenuPrograms, atStartMenuManager.Nodes, True, strCurrentUserPrograms)
 
-        liStatus.Text = str3 & " " & GetItemCounts(atStartMenuManager.Nodes)
+        liStatus.Text = strTotal & " " & GetItemCounts(atStartMenuManager.Nodes)
 
         ' Select mode shows every shortcut at once, since checkboxes and editing buttons are off
         ' there.
@@ -93,11 +93,11 @@ Public Class frmMain
         W10MPCL.MultiLanguage.ComponentUpdateLangText(cbiExpandAll, 917) ' 917 Expand all
         W10MPCL.MultiLanguage.TextBoxXWatermarkUpdateLangText(tbxFind, 870) ' 870 Find...
 
-        W10MPCL.MultiLanguage.StringUpdateLangText(str1, 94) ' 94 Unknown
-        W10MPCL.MultiLanguage.StringUpdateLangText(str2, 1702) ' 1702 Are you sure you want to delete the selected item(s)? These items will be deleted permanently.
-        W10MPCL.MultiLanguage.StringUpdateLangText(str3, 24) ' 24 Total
-        W10MPCL.MultiLanguage.StringUpdateLangText(str4, 112) ' 112 All Users Start Menu Programs
-        W10MPCL.MultiLanguage.StringUpdateLangText(str5, 111) ' 111 Current User Start Menu Programs
+        W10MPCL.MultiLanguage.StringUpdateLangText(strUnknown, 94) ' 94 Unknown
+        W10MPCL.MultiLanguage.StringUpdateLangText(strDeleteConfirm, 1702) ' 1702 Are you sure you want to delete the selected item(s)? These items will be deleted permanently.
+        W10MPCL.MultiLanguage.StringUpdateLangText(strTotal, 24) ' 24 Total
+        W10MPCL.MultiLanguage.StringUpdateLangText(strAllUsersPrograms, 112) ' 112 All Users Start Menu Programs
+        W10MPCL.MultiLanguage.StringUpdateLangText(strCurrentUserPrograms, 111) ' 111 Current User Start Menu Programs
     End Sub
 
     Private Sub SetDPIScale()
@@ -179,7 +179,7 @@ Public Class frmMain
                             ' start checked, so Remove includes them unless the user unchecks
                             ' them.
                             If strFileExt.ToLower <> ".website" AndAlso strPath <> "" AndAlso xPathExist = False Then
-                                objNode.Cells.Add(New Cell(str1))
+                                objNode.Cells.Add(New Cell(strUnknown))
                                 objNode.Checked = True
                                 SetAdvTree.SetNodeAsCriticalElementStyle(objNode)
                             Else
@@ -218,9 +218,9 @@ Public Class frmMain
                         Dim blnEmpty As Boolean = False
                         Try : blnEmpty = Not nf.HasChildNodes AndAlso Directory.GetFileSystemEntries(nf.Cells(1).Text).Length = 0 : Catch : End Try
                         If blnEmpty Then
-                            ' str1 is written here and compared in SetControlStatus. MultiLanguage
+                            ' strUnknown is written here and compared in SetControlStatus. MultiLanguage
                             ' runs before GetItems, so both sides see the same localized text.
-                            nf.Cells(5).Text = str1
+                            nf.Cells(5).Text = strUnknown
                             nf.Checked = True
                             SetAdvTree.SetNodeAsCriticalElementStyle(nf)
                         Else
@@ -271,7 +271,7 @@ Public Class frmMain
     End Sub
 
     Private Sub biRemove_Click(sender As Object, e As EventArgs) Handles biRemove.Click
-        If MessageBox.Show(str2 & vbCrLf & vbCrLf & strCancelAnytimePressESCKey, appTitle,
+        If MessageBox.Show(strDeleteConfirm & vbCrLf & vbCrLf & strCancelAnytimePressESCKey, appTitle,
                           MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.Yes Then
             GetAllCheckedPaths(atStartMenuManager.Nodes)
             For Each strPath As String In alDeletedPaths
@@ -421,7 +421,7 @@ Public Class frmMain
             If atStartMenuManager.SelectedNode.Tag = "Item" Then
                 ' Broken shortcuts cannot be launched. Open folder still works because the .lnk
                 ' file exists.
-                If atStartMenuManager.SelectedNode.Cells(5).Text <> str1 Then biLaunch.Enabled = True Else biLaunch.Enabled = False
+                If atStartMenuManager.SelectedNode.Cells(5).Text <> strUnknown Then biLaunch.Enabled = True Else biLaunch.Enabled = False
                 biOpenFolder.Enabled = True
             Else
                 biLaunch.Enabled = False : biOpenFolder.Enabled = True
