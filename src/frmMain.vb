@@ -104,12 +104,12 @@ Public Class frmMain
         FormSetting.SetFormAllControlsFontSize(Me)
         FormSetting.SetWindowStatus(Me, configKeyName)
 
-        Dim iconSizes As Integer = 16
+        Dim iconSize As Integer = 16
 
-        biRename.Image = MyClsIcon.GetImageFromMyDLLByDPI(20, iconSizes)
-        biRemove.Image = MyClsIcon.GetImageFromMyDLLByDPI(1, iconSizes)
-        biLaunch.Image = MyClsIcon.GetImageFromMyDLLByDPI(12, iconSizes)
-        biOpenFolder.Image = MyClsIcon.GetImageFromMyDLLByDPI(4, iconSizes)
+        biRename.Image = MyClsIcon.GetImageFromMyDLLByDPI(20, iconSize)
+        biRemove.Image = MyClsIcon.GetImageFromMyDLLByDPI(1, iconSize)
+        biLaunch.Image = MyClsIcon.GetImageFromMyDLLByDPI(12, iconSize)
+        biOpenFolder.Image = MyClsIcon.GetImageFromMyDLLByDPI(4, iconSize)
 
         W10MPCL.DPI.SetAdvTreeColumnWidth(atStartMenuManager)
         W10MPCL.DPI.SetAdvTreeNodeSpacing(atStartMenuManager)
@@ -248,9 +248,9 @@ Public Class frmMain
     Private Sub frmMain_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
         ' Visible columns are fitted to their content only when maximized and after loading.
         If initFinished AndAlso atStartMenuManager.Nodes.Count > 0 AndAlso WindowState = FormWindowState.Maximized Then
-            For Each nc As DevComponents.AdvTree.ColumnHeader In atStartMenuManager.Columns
-                If nc.Visible Then
-                    nc.AutoSize()
+            For Each ch As DevComponents.AdvTree.ColumnHeader In atStartMenuManager.Columns
+                If ch.Visible Then
+                    ch.AutoSize()
                 End If
             Next
         End If
@@ -313,11 +313,11 @@ Public Class frmMain
 
     Private Sub biLaunch_Click(sender As Object, e As EventArgs) Handles biLaunch.Click
         Try
-            Dim Process As New Process
+            Dim objProcess As New Process
             ' Starts the shortcut file rather than its target, so the shell applies the shortcut's
             ' own arguments.
-            Process.StartInfo.FileName = atStartMenuManager.SelectedNode.Cells(1).Text
-            Process.Start()
+            objProcess.StartInfo.FileName = atStartMenuManager.SelectedNode.Cells(1).Text
+            objProcess.Start()
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
@@ -333,24 +333,24 @@ Public Class frmMain
 
     Private Sub atStartMenuManager_AfterCellEditComplete(sender As Object, e As DevComponents.AdvTree.CellEditEventArgs) Handles atStartMenuManager.AfterCellEditComplete
         Try
-            Dim strTemp As String
+            Dim strOldPath As String
             Dim strNewPath As String
             Dim nf As DevComponents.AdvTree.Node = e.Cell.Parent
-            strTemp = nf.Cells(1).Text
+            strOldPath = nf.Cells(1).Text
             If nf.Tag = "Item" Then
-                Dim strDirectory As String = Path.GetDirectoryName(strTemp)
-                Dim strExtension As String = Path.GetExtension(strTemp)
+                Dim strDirectory As String = Path.GetDirectoryName(strOldPath)
+                Dim strExtension As String = Path.GetExtension(strOldPath)
                 ' The original extension is kept, so the edit changes only the name. Cells(1) is
                 ' updated so later actions use the new path. If the rename throws, Cells(1) keeps
                 ' the old path and the old name is put back.
                 strNewPath = strDirectory & "\" & nf.Text & strExtension
-                My.Computer.FileSystem.RenameFile(strTemp, nf.Text & strExtension)
+                My.Computer.FileSystem.RenameFile(strOldPath, nf.Text & strExtension)
                 nf.Cells(1).Text = strNewPath
             Else
-                strNewPath = Path.GetDirectoryName(strTemp) & "\" & nf.Text
-                My.Computer.FileSystem.RenameDirectory(strTemp, nf.Text)
+                strNewPath = Path.GetDirectoryName(strOldPath) & "\" & nf.Text
+                My.Computer.FileSystem.RenameDirectory(strOldPath, nf.Text)
                 nf.Cells(1).Text = strNewPath
-                SetChildPaths(nf.Nodes, strTemp, strNewPath)
+                SetChildPaths(nf.Nodes, strOldPath, strNewPath)
             End If
         Catch ex As Exception
             Dim nf As DevComponents.AdvTree.Node = e.Cell.Parent
