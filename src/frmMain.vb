@@ -232,7 +232,7 @@ Public Class frmMain
         Next
     End Sub
 
-    Private Function GetItemCounts(ByVal objNC As DevComponents.AdvTree.NodeCollection)
+    Private Function GetItemCounts(ByVal objNC As DevComponents.AdvTree.NodeCollection) As Integer
         Dim IntCount As Integer
         For Each nf As DevComponents.AdvTree.Node In objNC
             If Convert.ToString(nf.Tag) = "Item" Then
