@@ -1,4 +1,4 @@
-' One test a job of frmMain, run behind the registration check on a Start Menu laid out by Harness.
+' Tests of what frmMain does, run behind the registration check on a Start Menu laid out by Harness.
 Imports System.ComponentModel
 Imports System.Globalization
 Imports System.IO
@@ -10,9 +10,9 @@ Imports StartMenuManager
 Imports W10MPCL
 Imports Xunit
 
-Public Class JobTests
+Public Class MainFormTests
     <Fact>
-    Sub J2_ListsBothStartMenus()
+    Sub ListsBothStartMenus()
         LayOut()
         Dim f = LoadForm(), nc = f.atStartMenuManager.Nodes
         Assert.Equal({"Empty", "Tools", "Windows Accessories"}, nc.Take(3).Select(Function(n) n.Text).OrderBy(Function(s) s))
@@ -27,7 +27,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J3_FlagsBrokenShortcutsAndEmptyFolders()
+    Sub FlagsBrokenShortcutsAndEmptyFolders()
         LayOut()
         ' A folder holding only files that are not listed is not empty.
         File.WriteAllText(Path.Combine(Directory.CreateDirectory(Path.Combine(strAU, "Docs")).FullName, "help.url"), "")
@@ -53,7 +53,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J4_RemoveDeletesCheckedItemsAfterYes()
+    Sub RemoveDeletesCheckedItemsAfterYes()
         LayOut()
         Dim f = LoadForm()
         Answer(DialogResult.No) : f.biRemove.RaiseClick()
@@ -77,7 +77,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J5_RenameKeepsTheExtension()
+    Sub RenameKeepsTheExtension()
         LayOut()
         Dim f = LoadForm()
         Rename(f, "file", "renamed")
@@ -90,7 +90,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J8_ExpandAll()
+    Sub ExpandAll()
         LayOut()
         Dim f = LoadForm()
         f.cbiExpandAll.Checked = True
@@ -100,7 +100,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J9_FindSelectsTheNextMatch()
+    Sub FindSelectsTheNextMatch()
         LayOut()
         Dim f = LoadForm()
         Dim tbxFind = f.GetType.GetProperty("tbxFind", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)
@@ -119,7 +119,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J10_SelectModePassesTheClickedShortcut()
+    Sub SelectModePassesTheClickedShortcut()
         LayOut()
         isSelectMode = True
         Try
@@ -138,7 +138,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J11_OneClickTogglesAFolder()
+    Sub OneClickTogglesAFolder()
         LayOut()
         Dim f = LoadForm(), nTools = Find(f, "Tools")
         Click(f, nTools, 5)
@@ -154,7 +154,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J12_ButtonsFollowSelectionAndChecks()
+    Sub ButtonsFollowSelectionAndChecks()
         LayOut()
         Dim f = LoadForm(), atTree = f.atStartMenuManager
         Assert.True(f.biRemove.Enabled)
@@ -171,7 +171,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J13_LanguageFileReplacesTexts()
+    Sub LanguageFileReplacesTexts()
         LayOut()
         Dim ciUI = Thread.CurrentThread.CurrentUICulture, strTitle = appTitle
         Try
@@ -194,7 +194,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J14_WindowPlaceIsSavedAndRestored()
+    Sub WindowPlaceIsSavedAndRestored()
         LayOut()
         Dim f = LoadForm(), strSettings = Path.Combine(strRoot, "cu", "W10MPCL", "Settings.ini")
         f.Bounds = New Rectangle(30, 40, 700, 500)
@@ -207,7 +207,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J15_ContextMenuOffersThePanelCommands()
+    Sub ContextMenuOffersThePanelCommands()
         LayOut()
         Dim f = LoadForm(), cms = f.atStartMenuManager.ContextMenuStrip
         Click(f, Find(f, "Empty"), 40, MouseButtons.Right)
@@ -219,7 +219,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J16_MaximizedFitsVisibleColumns()
+    Sub MaximizedFitsVisibleColumns()
         LayOut()
         Dim f = LoadForm()
         f.WindowState = FormWindowState.Maximized
